@@ -21,8 +21,13 @@ Module ModMKGPXtoKML
 
 
     Public Sub OpenKML()
-        ' Opens the KML with whatever application the shell associates with it.
-        System.Diagnostics.Process.Start(FichierKML)
+        ' Opens the KML with whatever application the shell associates with it. Mono tries to run
+        ' the file itself, so there it is handed to xdg-open, which does not map backslashes.
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", Chr(34) & FichierKML.Replace("\", "/") & Chr(34))
+        Else
+            System.Diagnostics.Process.Start(FichierKML)
+        End If
     End Sub
 
 End Module

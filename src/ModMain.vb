@@ -1,6 +1,6 @@
 Module ModMain
     ''' <summary>
-    ''' CodeBase is a URI, so this yields a "file:\" prefix that InitProg strips.
+    ''' CodeBase is a URI, so this yields a "file:\" prefix (Windows) or "file:/" (Mono) that InitProg strips.
     ''' </summary>
     Public AppPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
     ''' <summary>
@@ -13,6 +13,7 @@ Module ModMain
     Public Sub InitProg()
         ' Must run before AppPath is used to locate language files.
         If Mid(AppPath, 1, 6) = "file:\" Then AppPath = Mid(AppPath, 7)
+        If Mid(AppPath, 1, 6) = "file:/" Then AppPath = Mid(AppPath, 6)
 
     End Sub
 
