@@ -73,8 +73,7 @@ Module Helpers
         Return f
     End Function
 
-    Public Function Convert(ByVal source As String, ByVal destination As String, Optional ByVal f As FrmMain = Nothing) As FrmMain
-        If f Is Nothing Then f = OpenForm()
+    Public Function Convert(ByVal source As String, ByVal destination As String, ByVal f As FrmMain) As FrmMain
         f.TextPathDestination.Text = destination
         f.TextPathSource.Text = source
         f.ButtonConvertion.PerformClick()
