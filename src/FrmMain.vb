@@ -171,10 +171,15 @@ Public Class FrmMain
             'Fichier GPX
             BarVisible = True
             TimerBar.Enabled = True
-            Conversion()
-            AfficheResultats()
-            Call CreationFichierKML()
-            If OpenAuto Then OpenKML()
+            ' A file that throws is reported as in a folder, and the lines below still reset the form.
+            Try
+                Conversion()
+                AfficheResultats()
+                Call CreationFichierKML()
+                If OpenAuto Then OpenKML()
+            Catch ex As Exception
+                MsgBox(Trad("Erreur dans le fichier GPX") & ":" & Path.GetFileName(FileInput) & RetourLigne & Trad("Probablement vide") & RetourLigne & Trad("ou ne venant pas d'un log de MK !!!"), MsgBoxStyle.Critical)
+            End Try
         End If
         ProgressBar2.Visible = False
         BarVisible = False

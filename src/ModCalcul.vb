@@ -145,10 +145,10 @@ Module ModCalcul
         If (GPS.NCFlag Or NC_FLAG_FREE) = GPS.NCFlag Then
             DureeModeLibre += 1
         Else
-            If (GPS.NCFlag Or NC_FLAG_PH) = GPS.NCFlag Then
+            If (GPS.NCFlag Or NC_FLAG_CH) = GPS.NCFlag Then
                 DureeModeHome += 1
             End If
-            If (GPS.NCFlag Or NC_FLAG_CH) = GPS.NCFlag Then
+            If (GPS.NCFlag Or NC_FLAG_PH) = GPS.NCFlag Then
                 DureeModeAide += 1
             End If
             If (GPS.NCFlag Or NC_FLAG_TARGET_REACHED) = GPS.NCFlag Then

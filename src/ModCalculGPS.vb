@@ -36,7 +36,9 @@ Module ModCalculGPS
 
         ' calculate angle between the two points
         useglat = Math.Sin(ulat1) * Math.Sin(ulat2) + Math.Cos(ulat1) * Math.Cos(ulat2) * Math.Cos(dlon)
-        ' Identical points give a cosine of 1, an angle of 0 and a distance of 0.
+        ' Identical points give a cosine of 1, an angle of 0 and a distance of 0. Rounding can put
+        ' that cosine just above 1, where Acos gives NaN.
+        If useglat > 1 Then useglat = 1
         useglat = Math.Acos(useglat) * RAD2DEG
 
         ' Calculate distance from point 1 to point 2 in specified units.

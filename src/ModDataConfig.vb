@@ -23,8 +23,8 @@ Module ModDataConfig
             LesData.Dispose()
         End If
         LesData = New DataSet(FileSTR)
-        ' Rows are read only when both the settings file and the schema file exist. Otherwise a
-        ' new empty table is built and written over the settings file.
+        ' Rows are read with the schema file when both files exist. Otherwise, or when the schema
+        ' cannot be read, the table is built here and the settings file is read into it.
         If System.IO.File.Exists(FileXML) And System.IO.File.Exists(AppPath & "\" & FileSTR & "S" & ExtConf) Then
             Try
                 ' The schema is read first so that the Nom and Value columns exist before the rows
@@ -33,7 +33,8 @@ Module ModDataConfig
                 LesData.ReadXml(FileXML)
             Catch ex As Exception
             End Try
-        Else 'si les fichiers n'existent pas on crée des fichiers par défaut
+        End If
+        If Not LesData.Tables.Contains(FileSTR) Then 'si les fichiers n'existent pas on crée des fichiers par défaut
             LesData.Tables.Add(FileSTR)
             With LesData.Tables(FileSTR)
                 .Columns.Add("Nom", GetType(String))
@@ -42,6 +43,10 @@ Module ModDataConfig
             Try
                 LesData.WriteXmlSchema(AppPath & "\" & FileSTR & "S" & ExtConf)
             Catch ex2 As Exception
+            End Try
+            Try
+                If System.IO.File.Exists(FileXML) Then LesData.ReadXml(FileXML)
+            Catch ex3 As Exception
             End Try
             SauveConfig()
         End If

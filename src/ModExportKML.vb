@@ -287,7 +287,7 @@ Module ModExportKML
 
     '-------------------------------------------------------------------------------
     Private Sub IconCibleHome()
-        ' This is the style for points with both the target and PH bits set.
+        ' This is the style for points with both the target and CH bits set.
         Ligne = Ligne & RetourLigne & "<StyleMap id=" & Chr(34) & "msn_shaded_dot_cible_home" & Chr(34) & ">"
         Ligne = Ligne & RetourLigne & Chr(9) & "<Pair>"
         Ligne = Ligne & RetourLigne & Chr(9) & Chr(9) & "<key>normal</key>"
@@ -328,7 +328,7 @@ Module ModExportKML
 
     '-------------------------------------------------------------------------------
     Private Sub IconCibleAide()
-        ' This is the style for points with both the target and CH bits set.
+        ' This is the style for points with both the target and PH bits set.
         Ligne = Ligne & RetourLigne & "<StyleMap id=" & Chr(34) & "msn_shaded_dot_cible_aide" & Chr(34) & ">"
         Ligne = Ligne & RetourLigne & Chr(9) & "<Pair>"
         Ligne = Ligne & RetourLigne & Chr(9) & Chr(9) & "<key>normal</key>"
@@ -415,7 +415,7 @@ Module ModExportKML
         ' The Document's description and name are appended after all placemarks. The name shows
         ' only the input file's name, without its folder.
         Ligne = Ligne & RetourLigne & "<description>" & Trad("De") & " " & GPSPointDebut.time & " " & Trad("à") & " " & GPSPointFin.time & "</description>"
-        Ligne = Ligne & RetourLigne & "<name>" & Trad("Vol") & ": " & fic.Name & "</name>"
+        Ligne = Ligne & RetourLigne & "<name>" & Trad("Vol") & ": " & System.Security.SecurityElement.Escape(fic.Name) & "</name>"
         Ligne = Ligne & RetourLigne & "<open>1</open>"
         Ligne = Ligne & RetourLigne & "</Document>"
         Ligne = Ligne & RetourLigne & "</kml>"
@@ -483,11 +483,11 @@ Module ModExportKML
                     If (GPS.NCFlag Or NC_FLAG_FREE) = GPS.NCFlag Then
                         Ligne = Ligne & RetourLigne & Trad("- GPS: Vol Libre")
                     Else
-                        ' PH is checked before CH, so when both bits are set only the
+                        ' CH is checked before PH, so when both bits are set only the
                         ' waypoint/home line is written.
-                        If (GPS.NCFlag Or NC_FLAG_PH) = GPS.NCFlag Then
+                        If (GPS.NCFlag Or NC_FLAG_CH) = GPS.NCFlag Then
                             Ligne = Ligne & RetourLigne & Trad("- GPS: Mode Waypoint ou Home")
-                        ElseIf (GPS.NCFlag Or NC_FLAG_CH) = GPS.NCFlag Then
+                        ElseIf (GPS.NCFlag Or NC_FLAG_PH) = GPS.NCFlag Then
                             Ligne = Ligne & RetourLigne & Trad("- GPS: Mode Aide")
                         End If
                         If (GPS.NCFlag Or NC_FLAG_TARGET_REACHED) = GPS.NCFlag Then
@@ -526,22 +526,22 @@ Module ModExportKML
                 Else
                     Ligne = Ligne & RetourLigne & "<visibility>0</visibility>"
                 End If
-                ' Style precedence is free flight first, then target with PH, target with CH,
-                ' target alone, PH, then CH. When none of these bits is set, no styleUrl is
+                ' Style precedence is free flight first, then target with CH, target with PH,
+                ' target alone, CH, then PH. When none of these bits is set, no styleUrl is
                 ' written and the point gets the viewer's default style.
                 If (GPS.NCFlag Or NC_FLAG_FREE) = GPS.NCFlag Then
                     ' These ids must match the StyleMap ids written by the Icon subs in the
                     ' header, or the reference resolves to nothing.
                     Ligne = Ligne & RetourLigne & "<styleUrl>#msn_shaded_dot</styleUrl>"
-                ElseIf ((GPS.NCFlag Or NC_FLAG_TARGET_REACHED) = GPS.NCFlag) And ((GPS.NCFlag Or NC_FLAG_PH) = GPS.NCFlag) Then
-                    Ligne = Ligne & RetourLigne & "<styleUrl>#msn_shaded_dot_cible_home</styleUrl>"
                 ElseIf ((GPS.NCFlag Or NC_FLAG_TARGET_REACHED) = GPS.NCFlag) And ((GPS.NCFlag Or NC_FLAG_CH) = GPS.NCFlag) Then
+                    Ligne = Ligne & RetourLigne & "<styleUrl>#msn_shaded_dot_cible_home</styleUrl>"
+                ElseIf ((GPS.NCFlag Or NC_FLAG_TARGET_REACHED) = GPS.NCFlag) And ((GPS.NCFlag Or NC_FLAG_PH) = GPS.NCFlag) Then
                     Ligne = Ligne & RetourLigne & "<styleUrl>#msn_shaded_dot_cible_aide</styleUrl>"
                 ElseIf (GPS.NCFlag Or NC_FLAG_TARGET_REACHED) = GPS.NCFlag Then
                     Ligne = Ligne & RetourLigne & "<styleUrl>#msn_shaded_dot_cible</styleUrl>"
-                ElseIf (GPS.NCFlag Or NC_FLAG_PH) = GPS.NCFlag Then
-                    Ligne = Ligne & RetourLigne & "<styleUrl>#msn_shaded_dot_home</styleUrl>"
                 ElseIf (GPS.NCFlag Or NC_FLAG_CH) = GPS.NCFlag Then
+                    Ligne = Ligne & RetourLigne & "<styleUrl>#msn_shaded_dot_home</styleUrl>"
+                ElseIf (GPS.NCFlag Or NC_FLAG_PH) = GPS.NCFlag Then
                     Ligne = Ligne & RetourLigne & "<styleUrl>#msn_shaded_dot_aide</styleUrl>"
                 End If
             Else

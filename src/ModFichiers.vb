@@ -26,11 +26,10 @@ Module ModFichiers
             Dim objReader As System.IO.StreamReader = System.IO.File.OpenText(LeFichier)
 
             MaLigne = objReader.ReadLine()
-            LeTexte = LeTexte & MaLigne & vbCrLf
 
             While MaLigne IsNot Nothing
-                MaLigne = objReader.ReadLine()
                 LeTexte = LeTexte & MaLigne & vbCrLf
+                MaLigne = objReader.ReadLine()
                 ' Keeps the window responsive while large files are read.
                 DoEvents()
             End While

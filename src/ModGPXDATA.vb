@@ -3,7 +3,7 @@ Module ModGPXDATA
     Private DataChargee As Boolean
     ''' <summary>
     ''' Replaces the previous DataSet on every call. A missing file leaves an empty DataSet, and a
-    ''' read error is only shown in a message box, not rethrown.
+    ''' read error is rethrown to the caller, which reports the file.
     ''' </summary>
     Private Sub ChargerGPXData(ByVal wFichier As String)
         DataChargee = True
@@ -15,7 +15,7 @@ Module ModGPXDATA
             Try
                 LesDataGPX.ReadXml(wFichier)
             Catch ex As Exception
-                MsgBox(ex)
+                Throw
             End Try
         End If
 
@@ -122,14 +122,13 @@ Module ModGPXDATA
                     GPSPointDebut = GPSPoint
                     DureeDebut = GPSPoint.FlightTime
                     TypePoint = 0
-                End If
-                ' This tests the source row count. If the last row is rejected, GPSPointFin keeps
-                ' its earlier value.
-                If i = LesTrackPoints.Count - 1 Then
-                    GPSPointFin = GPSPoint
-                    DureeFin = GPSPoint.FlightTime
+                ElseIf i = LesTrackPoints.Count - 1 Then
                     TypePoint = 2
                 End If
+                ' Each kept point becomes the end, so the last kept point is the end even when the
+                ' last row is rejected.
+                GPSPointFin = GPSPoint
+                DureeFin = GPSPoint.FlightTime
 
                 If AffExportCSV Then
                     ExportCSV(GPSPoint, TypePoint)

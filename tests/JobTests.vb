@@ -67,8 +67,14 @@ Public Class JobTests
         Assert.Contains("<name>Altitude Max:30,50 m</name>", doc)
         Assert.Contains("5.201000,45.101000,30.50", doc)
         Assert.Contains("Durée du Vol: 4 s", doc)
-        Assert.Contains("Libre: 2 / Aide: 1 / Home: 0 / Cherche: 0", doc)
+        Assert.Contains("Libre: 2 / Aide: 0 / Home: 1 / Cherche: 0", doc)
         Assert.Contains("<name>Vol: vol.gpx</name>", doc)
+        Using boites As New MsgBoxes()
+            Convert(Gpx(NewDir("c"), "c.gpx", "<trkpt lat=""46"" lon=""6""><ele>1</ele><time>2010</time></trkpt>"), sortie, f)
+            Assert.StartsWith("Erreur dans le fichier GPX:c.gpx", boites.Texts.Single())
+        End Using
+        Assert.True(f.ButtonConvertion.Enabled)
+        Assert.False(f.UseWaitCursor Or f.TimerBar.Enabled)
     End Sub
 
     <Fact>
@@ -102,22 +108,27 @@ Public Class JobTests
         Assert.Equal("Index;Vitesse /10 = Km/h ;Altitude cm;Sats;Direction GPS;Boussole;RC;Angle Tangage;Angle Roulis;Axe Cible;Distance Cible;" &
                      "Position Manettes Nick;Position Manettes Roll;Position Manettes Yaw;Correction GPS Nick;Correction GPS Roll;Correction GPS Yaw", lignes(0))
         Assert.Equal("2;180;3050;7;10;20;190;-3;4;45;12.5;1;2;3;5;6;7", lignes(2))
+        Convert(Gpx(NewDir("un"), "un.gpx", Pt(7, "45.1", "5.2", "10")), sortie, f)
+        Assert.Equal(2, File.ReadAllLines(Path.Combine(sortie, "2010-05-20T142207Z.csv")).Length)
     End Sub
 
     <Fact>
     Public Sub WrongGpsPoint_YesDropsItFromTheTrackNoKeepsIt()
-        Dim source As String = Gpx(NewDir("in"), "v.gpx", Pt(0, "45.1", "5.2", "10"), Pt(1, "47.5", "5.2", "10"), Pt(2, "45.101", "5.201", "12"))
+        Dim source As String = Gpx(NewDir("in"), "v.gpx", Pt(0, "45.1", "5.2", "10"), Pt(1, "47.5", "5.2", "10"), Pt(2, "45.101", "5.201", "12"), Pt(3, "47.6", "5.2", "10"))
         For Each reponse As String In {"Yes", "No"}
             Using boites As New MsgBoxes(reponse)
                 Dim sortie As String = NewDir(reponse)
                 Convert(source, sortie, Ouvre())
-                Assert.Contains("Voulez vous le supprimer ?", boites.Texts.Single())
+                Assert.Equal(2, boites.Texts.Count)
+                Assert.Contains("Voulez vous le supprimer ?", boites.Texts(1))
                 Dim doc As String = Kml(sortie)
                 If reponse = "Yes" Then
                     Assert.Contains("<name>Trace 2 points</name>", doc)
                     Assert.DoesNotContain("47.500000", doc)
+                    Assert.Contains("Durée du Vol: 3 s", doc)
+                    Assert.Contains("à 2010-05-20T14:22:02Z</description>", doc)
                 Else
-                    Assert.Contains("<name>Trace 3 points</name>", doc)
+                    Assert.Contains("<name>Trace 4 points</name>", doc)
                     Assert.Contains("5.200000,47.500000,10.00", doc)
                 End If
             End Using
@@ -189,6 +200,15 @@ Public Class JobTests
         Assert.Equal("Convert", f.ButtonConvertion.Text)
         Assert.Equal(sortie, f.TextPathDestination.Text)
         Assert.Equal(">>", f.ButtonOuvert.Text)
+        Dim schema As String = Path.Combine(AppPath, "ConfigsS.XML")
+        For Each dossier As Boolean In {True, False}
+            f.Close()
+            If dossier Then File.Delete(schema) : Directory.CreateDirectory(schema) Else Directory.Delete(schema) : File.WriteAllText(schema, "abîmé")
+            Redemarre()
+            f = Ouvre()
+            Assert.False(f.CheckBoxSats.Checked)
+            Assert.Equal(sortie, f.TextPathDestination.Text)
+        Next
     End Sub
 
     <Fact>

@@ -24,6 +24,7 @@ Public Class RuleTests
         Assert.Equal(60.002, CalcDistance(0, 0, 1, 0, 2), 3)
         Assert.Equal(111.195, CalcDistance(0, 0, 1, 0, 7), 3)
         Assert.Equal(78.63, CalcDistance(45, 5, 45, 6, 1), 2)
+        Assert.Equal(0, CalcDistance(44.9, 5, 44.9, 5, 1))
     End Sub
 
     <Theory>
@@ -69,11 +70,11 @@ Public Class RuleTests
 
     <Theory>
     <InlineData(&H1, "#msn_shaded_dot", 0, "- GPS: Vol Libre")>
-    <InlineData(&H22, "#msn_shaded_dot_cible_home", 1, "- GPS: Mode Waypoint ou Home")>
-    <InlineData(&H24, "#msn_shaded_dot_cible_aide", 1, "- GPS: Mode Aide")>
+    <InlineData(&H24, "#msn_shaded_dot_cible_home", 1, "- GPS: Mode Waypoint ou Home")>
+    <InlineData(&H22, "#msn_shaded_dot_cible_aide", 1, "- GPS: Mode Aide")>
     <InlineData(&H20, "#msn_shaded_dot_cible", 1, "- GPS: Cherche Cible")>
-    <InlineData(&H2, "#msn_shaded_dot_home", 1, "- GPS: Mode Waypoint ou Home")>
-    <InlineData(&H4, "#msn_shaded_dot_aide", 1, "- GPS: Mode Aide")>
+    <InlineData(&H4, "#msn_shaded_dot_home", 1, "- GPS: Mode Waypoint ou Home")>
+    <InlineData(&H2, "#msn_shaded_dot_aide", 1, "- GPS: Mode Aide")>
     <InlineData(&H0, "", 1, "Etats NC: 0")>
     Public Sub TracePlacemark_StyleVisibilityAndModeLineFollowTheNcFlag(ByVal nc As Integer, ByVal style As String, ByVal visible As Integer, ByVal ligne As String)
         ResetCalcul()
