@@ -3,7 +3,7 @@ Module ModGPXDATA
     Private DataChargee As Boolean
     ''' <summary>
     ''' Replaces the previous DataSet on every call. A missing file leaves an empty DataSet, and a
-    ''' read error is rethrown to the caller, which reports the file.
+    ''' read error goes to the caller, which reports the file.
     ''' </summary>
     Private Sub ChargerGPXData(ByVal wFichier As String)
         DataChargee = True
@@ -12,11 +12,7 @@ Module ModGPXDATA
         LesDataGPX = New DataSet("GPX")
 
         If System.IO.File.Exists(wFichier) Then
-            Try
-                LesDataGPX.ReadXml(wFichier)
-            Catch ex As Exception
-                Throw
-            End Try
+            LesDataGPX.ReadXml(wFichier)
         End If
 
     End Sub
@@ -26,7 +22,6 @@ Module ModGPXDATA
     ''' point row i.
     ''' </summary>
     Public Sub Conversion()
-        Dim LesRows() As String
         Dim i As Int32
 
         Dim NbInvalide As Integer = 0
@@ -35,12 +30,11 @@ Module ModGPXDATA
 
         ResetCalcul()
 
-        Dim TrkPoints As DataTableCollection = LesDataGPX.Tables
-        LesRows = {}
+        Dim LesTables As DataTableCollection = LesDataGPX.Tables
 
 
-        Dim TableTrkPts As DataTable = TrkPoints("trkpt")
-        Dim TableExtension As DataTable = TrkPoints("extensions")
+        Dim TableTrkPts As DataTable = LesTables("trkpt")
+        Dim TableExtension As DataTable = LesTables("extensions")
 
         Dim LesTrackPoints As DataRowCollection = TableTrkPts.Rows
         Dim LesExtension As DataRowCollection = TableExtension.Rows
@@ -65,7 +59,7 @@ Module ModGPXDATA
                 uneDistance = CalcDistance(GPSPointDebut.lat, GPSPointDebut.lon, Val(LesTrackPoints(i).Item("lat")), Val(LesTrackPoints(i).Item("lon")), 1)
                 If uneDistance > DistanceMaxErreur Then
                     Dim Msg As String
-                    Dim AnsGext As MsgBoxResult
+                    Dim Reponse As MsgBoxResult
 
                     Msg = Trad("Erreur Point GPS !") & RetourLigne & _
                           Trad("Point GPS à") & " " & Format(uneDistance, "0") & " Km" & RetourLigne & _
@@ -73,9 +67,9 @@ Module ModGPXDATA
                           RetourLigne & _
                           Trad("Voulez vous le supprimer ?")
 
-                    AnsGext = MsgBox(Msg, MsgBoxStyle.Question Or MsgBoxStyle.YesNo)
+                    Reponse = MsgBox(Msg, MsgBoxStyle.Question Or MsgBoxStyle.YesNo)
 
-                    If AnsGext = MsgBoxResult.Yes Then
+                    If Reponse = MsgBoxResult.Yes Then
                         ' Each rejected point shortens the array by one. Kept points go to i -
                         ' NbInvalide, which keeps them contiguous.
                         ReDim Preserve GPSTous(GPSTous.GetUpperBound(0) - 1)
