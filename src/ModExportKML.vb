@@ -33,8 +33,6 @@ Module ModExportKML
 
     '-------------------------------------------------------------------------------
     Public Sub CreationFichierKML()
-        Dim fic As New System.IO.FileInfo(FileInput)
-
         ' Colons are stripped because Windows file names cannot contain them. GPSTous must hold at
         ' least one point, or reading index 0 fails.
         FichierKML = PathSave & "\" & GPSTous(0).time.Replace(":", "") & ".KML"
@@ -382,7 +380,7 @@ Module ModExportKML
     End Sub
 
     '-------------------------------------------------------------------------------
-    Private Sub MKLLookAt(ByVal GPS As StrucPointGPS, Optional ByVal IsTrace As Boolean = False)
+    Private Sub KMLLookAt(ByVal GPS As StrucPointGPS, Optional ByVal IsTrace As Boolean = False)
 
         ' This is the centre of the bounding box; for example, LatMin 45.0 and LatMax 45.2 give
         ' 45.1. LatMin, LatMax, LonMin and LonMax must already cover the whole log before export.
@@ -435,7 +433,7 @@ Module ModExportKML
             Ligne = Ligne & RetourLigne & "</description>"
             ' IsTrace is not passed here, so statistic placemarks always get the +16 m camera
             ' range.
-            MKLLookAt(GPS.GPS)
+            KMLLookAt(GPS.GPS)
             Ligne = Ligne & RetourLigne & "<styleUrl>root://styles#default+icon=0x307</styleUrl>"
             Ligne = Ligne & RetourLigne & "<Point>"
             ' Extrude draws a vertical line from the point down to the ground; CreationFichierKML
@@ -467,14 +465,14 @@ Module ModExportKML
             End If
             Ligne = Ligne & RetourLigne & "<description>" & Format(GPS.GroundSpeed, "0.0") & " Km/h / " & Format(GPS.ele, "0.00") & " m / " & GPS.sat.ToString & " Sats" & RetourLigne & Trad("à") & ": " & GPS.time & RetourLigne
             If IsTrace Then
-                If ModDataConfigVariables.AffFlightTime Then Ligne = Ligne & RetourLigne & Trad("Temps de Vol") & ": " & GPS.FlightTime.ToString & " s"
-                If ModDataConfigVariables.AffCourse Then Ligne = Ligne & RetourLigne & Trad("Direction GPS") & ": " & GPS.Course.ToString & " °"
-                If ModDataConfigVariables.AffCompass Then Ligne = Ligne & RetourLigne & Trad("Boussole") & ": " & GPS.Compass.ToString & " °"
-                If ModDataConfigVariables.AffVoltage Then Ligne = Ligne & RetourLigne & Trad("Voltage") & ": " & GPS.Voltage.ToString & " Volts"
-                If ModDataConfigVariables.AffRCQuality Then Ligne = Ligne & RetourLigne & Trad("Qualité RC") & ": " & GPS.RCQuality.ToString
-                If ModDataConfigVariables.AffNickAngle Then Ligne = Ligne & RetourLigne & Trad("Angle Tangage") & ": " & GPS.NickAngle.ToString & " °"
-                If ModDataConfigVariables.AffRollAngle Then Ligne = Ligne & RetourLigne & Trad("Angle Roulis") & ": " & GPS.RollAngle.ToString & " °"
-                If ModDataConfigVariables.AffNCFlag Then
+                If AffFlightTime Then Ligne = Ligne & RetourLigne & Trad("Temps de Vol") & ": " & GPS.FlightTime.ToString & " s"
+                If AffCourse Then Ligne = Ligne & RetourLigne & Trad("Direction GPS") & ": " & GPS.Course.ToString & " °"
+                If AffCompass Then Ligne = Ligne & RetourLigne & Trad("Boussole") & ": " & GPS.Compass.ToString & " °"
+                If AffVoltage Then Ligne = Ligne & RetourLigne & Trad("Voltage") & ": " & GPS.Voltage.ToString & " Volts"
+                If AffRCQuality Then Ligne = Ligne & RetourLigne & Trad("Qualité RC") & ": " & GPS.RCQuality.ToString
+                If AffNickAngle Then Ligne = Ligne & RetourLigne & Trad("Angle Tangage") & ": " & GPS.NickAngle.ToString & " °"
+                If AffRollAngle Then Ligne = Ligne & RetourLigne & Trad("Angle Roulis") & ": " & GPS.RollAngle.ToString & " °"
+                If AffNCFlag Then
                     Ligne = Ligne & RetourLigne & Trad("Etats NC") & ": " & GPS.NCFlag.ToString
                     ' (x Or FLAG) = x holds only when every bit of FLAG is already set in x. For
                     ' example, NCFlag 5 with a flag of 4 gives 5 Or 4 = 5, so the test passes. In
@@ -510,18 +508,18 @@ Module ModExportKML
                     ' A blank line separates the flag list from the fields that follow.
                     Ligne = Ligne & RetourLigne
                 End If
-                If ModDataConfigVariables.AffTargetBearing Then Ligne = Ligne & RetourLigne & Trad("Axe Cible") & ": " & GPS.TargetBearing.ToString & " °"
-                If ModDataConfigVariables.AffTargetDistance Then Ligne = Ligne & RetourLigne & Trad("Distance Cible") & ": " & GPS.TargetDistance.ToString & " m"
-                If ModDataConfigVariables.AffRCSticks Then Ligne = Ligne & RetourLigne & Trad("Position Manettes") & ": " & GPS.RCSticks
-                If ModDataConfigVariables.AffGPSSticks Then Ligne = Ligne & RetourLigne & Trad("Correction GPS") & ": " & GPS.GPSSticks
+                If AffTargetBearing Then Ligne = Ligne & RetourLigne & Trad("Axe Cible") & ": " & GPS.TargetBearing.ToString & " °"
+                If AffTargetDistance Then Ligne = Ligne & RetourLigne & Trad("Distance Cible") & ": " & GPS.TargetDistance.ToString & " m"
+                If AffRCSticks Then Ligne = Ligne & RetourLigne & Trad("Position Manettes") & ": " & GPS.RCSticks
+                If AffGPSSticks Then Ligne = Ligne & RetourLigne & Trad("Correction GPS") & ": " & GPS.GPSSticks
             End If
             Ligne = Ligne & RetourLigne & "</description>"
-            MKLLookAt(GPS, IsTrace)
+            KMLLookAt(GPS, IsTrace)
 
             If IsTrace Then
                 ' A trace point starts visible only when flag display is on and the point is not
                 ' in free flight. All other trace points start hidden.
-                If ModDataConfigVariables.AffNCFlag And ((GPS.NCFlag Or NC_FLAG_FREE) <> GPS.NCFlag) Then
+                If AffNCFlag And ((GPS.NCFlag Or NC_FLAG_FREE) <> GPS.NCFlag) Then
                     Ligne = Ligne & RetourLigne & "<visibility>1</visibility>"
                 Else
                     Ligne = Ligne & RetourLigne & "<visibility>0</visibility>"
