@@ -78,10 +78,10 @@ Module ModCalcul
         GPSTarget.GPS.lat = 0
         GPSTarget.GPS.lon = 0
         GPSTarget.Moy = 0
-        ModMKGPXtoKML.LatMin = 180
-        ModMKGPXtoKML.LatMax = -180
-        ModMKGPXtoKML.LonMin = 180
-        ModMKGPXtoKML.LonMax = -180
+        LatMin = 180
+        LatMax = -180
+        LonMin = 180
+        LonMax = -180
         DureeDebut = 0
         DureeFin = 0
         DureeModeLibre = 0

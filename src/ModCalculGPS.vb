@@ -52,14 +52,7 @@ Module ModCalculGPS
     Public Function Heading(ByVal lat1 As Double, ByVal lon1 As Double, ByVal lat2 As Double, ByVal lon2 As Double) As Double
 
 
-        Dim distance, direction, x, dx, dy, ulat1, ulat2, useglat, avlat, dlon As Double
-        Dim u(3) As Double
-
-        u(0) = 3958.754
-        u(1) = 6370.997
-        u(2) = 3437.865
-
-        Dim nUnits As Integer = 2
+        Dim direction, x, dx, dy, avlat As Double
 
         ' Change the value of lat if it is over 90.
         If (lat1) > 90 Then
@@ -68,20 +61,6 @@ Module ModCalculGPS
         If (lat2) > 90 Then
             lat2 = lat2 - 180
         End If
-
-        ' Calculate ulat1, ulat2, and dlon
-        ulat1 = ((lat1) * DEG2RAD)
-        ulat2 = ((lat2) * DEG2RAD)
-
-        ' difference between the two longitudes
-        dlon = Math.Abs(lon1 - lon2) * DEG2RAD
-
-        ' calculate angle between the two points
-        useglat = Math.Sin(ulat1) * Math.Sin(ulat2) + Math.Cos(ulat1) * Math.Cos(ulat2) * Math.Cos(dlon)
-        useglat = Math.Acos(useglat) * RAD2DEG
-
-        ' Calculate distance from point 1 to point 2 in specified units.
-        distance = useglat * (Math.PI) * (u(nUnits)) / 180
 
         dx = Math.Abs(lon1 - lon2) * DEG2RAD
         dy = Math.Abs(lat1 - lat2) * DEG2RAD
