@@ -50,7 +50,7 @@ Module ModDataConfig
             End Try
             SauveConfig()
         End If
-        DateSauvegardeConfig = System.IO.File.GetLastWriteTime(PathConfig & "\" & FileSTR & ExtConf)
+        DateSauvegardeConfig = System.IO.File.GetLastWriteTime(FileXML)
     End Sub
 
     ''' <summary>
@@ -65,7 +65,7 @@ Module ModDataConfig
         FileXML = PathConfig & "\" & FileSTR & ExtConf
         Try
             LesData.WriteXml(FileXML)
-            DateSauvegardeConfig = System.IO.File.GetLastWriteTime(PathConfig & "\" & FileSTR & ExtConf)
+            DateSauvegardeConfig = System.IO.File.GetLastWriteTime(FileXML)
         Catch ex2 As Exception
             MsgBox("Impossible d'écrire le fichier de Config", MsgBoxStyle.Critical)
         End Try
@@ -80,7 +80,7 @@ Module ModDataConfig
         End If
         Dim TabReponse() As DataRow
         Dim Cherche As String
-        Dim Table1 As New DataTable
+        Dim Table1 As DataTable
         ' Nom must not contain a single quote, or the filter expression no longer parses.
         Cherche = "Nom = '" & Nom & "'"
         Table1 = LesData.Tables(FileSTR)
@@ -115,7 +115,7 @@ Module ModDataConfig
         Dim TabReponse() As DataRow
         Dim Lecture As String
         Dim Cherche As String
-        Dim Table1 As New DataTable
+        Dim Table1 As DataTable
         Lecture = ""
         Cherche = "Nom = '" & Nom & "'"
         Table1 = LesData.Tables(FileSTR)

@@ -64,7 +64,7 @@ Module ModTrad
         Dim ChaineLue As String = ""
         Dim LesRows() As System.Data.DataRow
         Dim LeFilter As String
-        Dim LaTable As DataTable = New DataTable
+        Dim LaTable As DataTable
 
 
         ' A quote would end the string literal in the Select filter, so words are stored with
