@@ -149,7 +149,7 @@ Public Class FrmMain
                     Refresh()
                     If OpenAuto Then OpenKML()
                 Catch ex As Exception
-                    MsgBox(Trad("Erreur dans le fichier GPX") & ":" & s & RetourLigne & Trad("Probablement vide") & RetourLigne & Trad("ou ne venant pas d'un log de MK !!!"), MsgBoxStyle.Critical)
+                    AfficheErreurFichier(s)
                 End Try
                 ProgressBar1.Value = j
                 Refresh()
@@ -178,7 +178,7 @@ Public Class FrmMain
                 Call CreationFichierKML()
                 If OpenAuto Then OpenKML()
             Catch ex As Exception
-                MsgBox(Trad("Erreur dans le fichier GPX") & ":" & Path.GetFileName(FileInput) & RetourLigne & Trad("Probablement vide") & RetourLigne & Trad("ou ne venant pas d'un log de MK !!!"), MsgBoxStyle.Critical)
+                AfficheErreurFichier(Path.GetFileName(FileInput))
             End Try
         End If
         ProgressBar2.Visible = False
@@ -188,6 +188,12 @@ Public Class FrmMain
         ButtonConvertion.Enabled = TestConvertionPossible()
         Me.UseWaitCursor = False
         DoEvents()
+    End Sub
+    ''' <summary>
+    ''' Reports, by its name, a GPX file that could not be converted, in single-file and folder runs alike.
+    ''' </summary>
+    Private Sub AfficheErreurFichier(ByVal NomFichier As String)
+        MsgBox(Trad("Erreur dans le fichier GPX") & ":" & NomFichier & RetourLigne & Trad("Probablement vide") & RetourLigne & Trad("ou ne venant pas d'un log de MK !!!"), MsgBoxStyle.Critical)
     End Sub
     ''' <summary>
     ''' Max and Min show fields of the GPS record held in each statistic, and Moy shows its average.
